@@ -9,7 +9,7 @@ Namespace Passwordstate
         End Function
         Public Shared Sub AddDebugInfoData(Title As String, Details As String, Type As String)
             Try
-                IO.File.AppendAllText(Web.HttpRuntime.AppDomainAppPath & "App_Data/debug.log", Now.ToString("s") & " " & Type & " " & Title & ": " & Details & vbLf)
+                IO.File.AppendAllText(Web.HttpRuntime.AppDomainAppPath & "App_Data/debug.log", Now.ToString("s") & " " & Type & " " & Title & ": " & Details.Replace(vbLf, " ") & vbLf)
             Catch
             End Try
         End Sub
