@@ -43,14 +43,14 @@ Partial Public Class upgrades_auth_forms
 
         Try
 
-                Dim ADUserConnection As New OleDb.OleDbConnection("Provider=SQLNCLI11;" & System.Configuration.ConfigurationManager.ConnectionStrings("PasswordstateConnectionString").ConnectionString)
+                Using ADUserConnection As New OleDb.OleDbConnection("Provider=SQLNCLI11;" & System.Configuration.ConfigurationManager.ConnectionStrings("PasswordstateConnectionString").ConnectionString)
                 ADUserConnection.Open()
 
                 sql = "SELECT * FROM [UserAccounts] WHERE (UserID = ?)"
-                Dim ADUserCMD As New OleDb.OleDbCommand(sql, ADUserConnection)
+                Using ADUserCMD As New OleDb.OleDbCommand(sql, ADUserConnection)
                 ADUserCMD.Parameters.AddWithValue("@UserID", UserName)
 
-                Dim dataReader As OleDb.OleDbDataReader = ADUserCMD.ExecuteReader
+                Using dataReader As OleDb.OleDbDataReader = ADUserCMD.ExecuteReader
                 If dataReader.HasRows Then
                     While dataReader.Read
                         If Password = Passwordstate.Password.ExtractPasswordValue("UserAccounts", "UserID", UserName, "Password", Passwordstate.Crypto.AES_Decrypt(Passwordstate.Common.CheckNullByte(dataReader("Password")))) Then
@@ -59,9 +59,9 @@ Partial Public Class upgrades_auth_forms
                     End While
                 End If
 
-                dataReader.Dispose()
-                ADUserCMD.Dispose()
-                ADUserConnection.Dispose()
+                End Using
+                End Using
+                End Using
 
         Catch ex As Exception
             HttpContext.Current.Session("ErrorCode") = ex.Message.ToString

@@ -34,6 +34,9 @@ Module Tests
 
         Dim Log = "src/App_Data/debug.log", Before = If(IO.File.Exists(Log), IO.File.ReadAllText(Log).Length, 0)
         Check("value stored for another user", Refused(Logon("copy", "secret")) AndAlso IO.File.ReadAllText(Log).Substring(Before).Contains("Stored value is not for UserAccounts|UserID|copy|Password|"))
+        Dim Sqlite = Diagnostics.Process.Start("sqlite3", {"src/App_Data/users.db", "DELETE FROM UserAccounts WHERE UserID='copy'"})
+        Sqlite.WaitForExit()
+        Check("database released after a failed logon", Sqlite.ExitCode = 0)
 
         Console.WriteLine(Passed & " passed, " & Failed & " failed")
         Return If(Failed = 0, 0, 1)
