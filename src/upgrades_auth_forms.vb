@@ -14,7 +14,7 @@ Partial Public Class upgrades_auth_forms
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
 
         If Not Page.IsPostBack
-            Session.Timeout = CInt("1440")
+            Session.Timeout = 1440
             litHead.Text = Environment.NewLine & Passwordstate.Common.ReturnCSSStyling()
         End If
 
