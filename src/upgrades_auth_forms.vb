@@ -37,7 +37,6 @@ Partial Public Class upgrades_auth_forms
 
     Public Shared Function AuthenticateUser(UserName as String, Password As String) As Boolean
 
-        Dim DebugMessage As String = ""
         Dim ReturnValue as Boolean = False
         Dim sql As String = ""
 
